@@ -62,9 +62,7 @@ Public Class Form1
             'Brings picture fulfil to the pbox
             Dim c As Integer = 445 'sets max width
             Dim c2 As Integer = 333 'sets max height
-            ' VB strings have no escape sequences, so "\\" puts two backslash characters into the
-            ' path.
-            Dim image As Bitmap = New Bitmap(FileListBox1.Path & "\\" & FileListBox1.FileName)
+            Dim image As Bitmap = New Bitmap(IO.Path.Combine(FileListBox1.Path, FileListBox1.FileName))
             Dim mwidth As Integer 'It can als change height
 
             ' Fits the image into a 445x333 view, and factor becomes view pixels per source pixel.
@@ -83,7 +81,7 @@ Public Class Form1
                     factor = c / image.Width
                     mwidth = c
                     mheight = factor * image.Height
-                ElseIf image.Width < image.Height Then
+                ElseIf image.Width <= image.Height Then
                     factor = c2 / image.Height
                     mheight = c2
                     mwidth = image.Width * factor
@@ -145,7 +143,7 @@ Public Class Form1
             ' x 200.
             cropX = cropX / factor
             cropY = cropY / factor
-            Dim image As Bitmap = New Bitmap(FileListBox1.Path & "\\" & FileListBox1.FileName, True)
+            Dim image As Bitmap = New Bitmap(IO.Path.Combine(FileListBox1.Path, FileListBox1.FileName), True)
             ' A plain click leaves the size at 0, so nothing is saved and the next file is
             ' selected.
             If cropWidth > 1 And cropHeight > 1 Then
@@ -172,11 +170,11 @@ Public Class Form1
                     End If
                     ' Tries name_cropped.ext first, then name_cropped0, name_cropped1 and so on
                     ' until the name is free.
-                    Dim file As String = path & "\" & fileName & "_cropped" & "." & c3.Text.ToLower
+                    Dim file As String = IO.Path.Combine(path, fileName & "_cropped" & "." & c3.Text.ToLower)
                     Dim fi As IO.FileInfo = New IO.FileInfo(file)
                     Dim c As Integer = 0
                     Do While fi.Exists = True
-                        file = path & "\" & fileName & "_cropped" & c.ToString & "." & c3.Text.ToLower
+                        file = IO.Path.Combine(path, fileName & "_cropped" & c.ToString & "." & c3.Text.ToLower)
                         fi = New IO.FileInfo(file)
                         c = c + 1
                     Loop
@@ -237,7 +235,7 @@ Public Class Form1
                             previewFactor = c / crp.Width
                             mwidth = c
                             mheight = previewFactor * crp.Height
-                        ElseIf crp.Width < crp.Height Then
+                        ElseIf crp.Width <= crp.Height Then
                             previewFactor = c2 / crp.Height
                             mheight = c2
                             mwidth = crp.Width * previewFactor
@@ -437,7 +435,7 @@ Public Class Form1
 
             ' Rebuilds the crop from the file on disk, using the source-pixel rectangle kept from
             ' the preview step.
-            Dim image As Bitmap = New Bitmap(FileListBox1.Path & "\\" & FileListBox1.FileName)
+            Dim image As Bitmap = New Bitmap(IO.Path.Combine(FileListBox1.Path, FileListBox1.FileName))
 
             Dim rect As Rectangle
             rect = New Rectangle(cropX, cropY, cropWidth, cropHeight)
@@ -454,11 +452,11 @@ Public Class Form1
             Else
                 path = Text1.Text
             End If
-            Dim file As String = path & "\" & fileName & "_cropped" & "." & c3.Text.ToLower
+            Dim file As String = IO.Path.Combine(path, fileName & "_cropped" & "." & c3.Text.ToLower)
             Dim fi As IO.FileInfo = New IO.FileInfo(file)
             Dim c As Integer = 0
             Do While fi.Exists = True
-                file = path & "\" & fileName & "_cropped" & c.ToString & "." & c3.Text.ToLower
+                file = IO.Path.Combine(path, fileName & "_cropped" & c.ToString & "." & c3.Text.ToLower)
                 fi = New IO.FileInfo(file)
                 c = c + 1
             Loop
