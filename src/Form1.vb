@@ -102,6 +102,7 @@ Public Class Form1
             Loop
             p.Width = mwidth
             p.Height = mheight
+            If p.Image IsNot Nothing Then p.Image.Dispose()
             p.Image = image
 
             GC.Collect()
@@ -200,6 +201,9 @@ Public Class Form1
                     If c3.Text = "Wmf" Then
                         crp.Save(file, System.Drawing.Imaging.ImageFormat.Wmf)
                     End If
+                    g.Dispose()
+                    crp.Dispose()
+                    st.Dispose()
                 Else
                     'Diplays preview
                     Button3.Visible = True
@@ -210,6 +214,8 @@ Public Class Form1
                     Dim crp As Bitmap = New Bitmap(cropWidth, cropHeight)
                     Dim g As Graphics = Graphics.FromImage(crp)
                     g.DrawImage(st, 0, 0, rect, GraphicsUnit.Pixel)
+                    g.Dispose()
+                    st.Dispose()
 
 
                     'Resizes picture to fulfil the pbox
@@ -251,6 +257,7 @@ Public Class Form1
                     Loop
                     p.Width = mwidth
                     p.Height = mheight
+                    If p.Image IsNot Nothing Then p.Image.Dispose()
                     p.Image = crp
                     p.Enabled = False
                     DriveListBox1.Enabled = False
@@ -267,9 +274,11 @@ Public Class Form1
             image.Dispose()
             GC.Collect()
             ' Moves to the next file after a save or a skip. At the last file this throws and the
-            ' catch only refreshes.
+            ' catch only refreshes. Argument errors, as from that step or a click with no file chosen,
+            ' stay quiet; other failures, such as a save that fails, are shown.
             FileListBox1.SetSelected(FileListBox1.SelectedIndex + 1, True)
         Catch ex As Exception
+            If Not TypeOf ex Is ArgumentException Then MsgBox(ex.Message, MsgBoxStyle.OkOnly, "SpeeDoCrop")
             p.Refresh()
         End Try
     End Sub
@@ -305,7 +314,9 @@ Public Class Form1
                 cropWidth = ex - cx
                 cropHeight = ey - d
                 ' Drawn straight on the control, so the Refresh on the next move erases it.
-                p.CreateGraphics.DrawRectangle(cropPen, cx, d, cropWidth, cropHeight)
+                Using g As Graphics = p.CreateGraphics
+                    g.DrawRectangle(cropPen, cx, d, cropWidth, cropHeight)
+                End Using
                 ' From here on cropWidth and cropHeight are in source pixels, using the same
                 ' factor as the corner. A 100 px wide drag at factor 0.5 gives a 200 px wide crop.
                 cropWidth = cropWidth / factor
@@ -481,6 +492,9 @@ Public Class Form1
             If c3.Text = "Wmf" Then
                 crp.Save(file, System.Drawing.Imaging.ImageFormat.Wmf)
             End If
+            g.Dispose()
+            crp.Dispose()
+            st.Dispose()
             cropWidth = 0
             cropHeight = 0
             image.Dispose()
@@ -488,7 +502,8 @@ Public Class Form1
             FileListBox1.SetSelected(FileListBox1.SelectedIndex + 1, True)
         Catch ex As Exception
             ' Any failure here, including stepping past the last file, selects the first file
-            ' again.
+            ' again. Other failures than that step, such as a failed save, are shown first.
+            If Not TypeOf ex Is ArgumentOutOfRangeException Then MsgBox(ex.Message, MsgBoxStyle.OkOnly, "SpeeDoCrop")
             FileListBox1.SetSelected(0, True)
         End Try
     End Sub

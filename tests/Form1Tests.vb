@@ -47,6 +47,25 @@ Public Class Form1Tests
         Mouse(form, "Up", MouseButtons.Left, 110, 60)
     End Sub
 
+    ' Runs action, closing each message box that it shows, and counts them.
+    Private Shared Function MessagesDuring(ByVal action As Action) As Integer
+        Dim shown As Integer = 0
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick,
+            Sub()
+                For Each open As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                    If Not TypeOf open Is Form1 Then
+                        open.Close()
+                        shown += 1
+                    End If
+                Next
+            End Sub
+        timer.Start()
+        action()
+        timer.Dispose()
+        Return shown
+    End Function
+
     <Fact>
     Public Sub StartWithoutSettingsWritesTheDefaults()
         Registry.CurrentUser.DeleteSubKeyTree("Software\SpeeDoCrop", False)
@@ -148,6 +167,10 @@ Public Class Form1Tests
             Assert.Equal(New Size(100, 50), saved.Size)
             Assert.Equal(ImageFormat.Png, saved.RawFormat)
         End Using
+
+        ' A save that fails is shown.
+        form.Text1.Text = Path.Combine(output, "gone")
+        Assert.Equal(1, MessagesDuring(Sub() Drag(form)))
     End Sub
 
     <Fact>
@@ -169,6 +192,11 @@ Public Class Form1Tests
         End Using
         Assert.Equal(1, form.FileListBox1.SelectedIndex)
         Assert.Equal(New Size(300, 200), form.p.Image.Size)
+
+        ' A save that fails is shown.
+        Drag(form)
+        form.Text1.Text = Path.Combine(output, "gone")
+        Assert.Equal(1, MessagesDuring(Sub() form.Button3.PerformClick()))
     End Sub
 
     <Fact>
@@ -177,7 +205,11 @@ Public Class Form1Tests
         Picture(Path.Combine(folder, "a.png"), 600, 600)
         Dim form As Form1 = Start(folder, "", "y")
         form.FileListBox1.SetSelected(0, True)
-        Drag(form)
+        ' A square crop larger than the view is previewed at the view's height.
+        Mouse(form, "Down", MouseButtons.Left, 10, 10)
+        Mouse(form, "Move", MouseButtons.Left, 320, 320)
+        Mouse(form, "Up", MouseButtons.Left, 320, 320)
+        Assert.Equal(New Size(333, 333), form.p.Size)
         Assert.True(form.Button4.Visible)
 
         form.Button4.PerformClick()
