@@ -60,30 +60,30 @@ Public Class Form1
         Try
             factor = 1
             'Brings picture fulfil to the pbox
-            Dim c As Integer = 445 'sets max width
-            Dim c2 As Integer = 333 'sets max height
+            Dim maxWidth As Integer = 445 'sets max width
+            Dim maxHeight As Integer = 333 'sets max height
             Dim image As Bitmap = New Bitmap(IO.Path.Combine(FileListBox1.Path, FileListBox1.FileName))
             Dim mwidth As Integer 'It can als change height
 
             ' Fits the image into a 445x333 view, and factor becomes view pixels per source pixel.
             ' For example, 890x300 gives factor 0.5 and a 445x150 view. p stretches its image, so
             ' resizing p is what scales it.
-            If image.Width > c And image.Height < c2 Then
-                factor = c / image.Width
-                mwidth = c
+            If image.Width > maxWidth And image.Height < maxHeight Then
+                factor = maxWidth / image.Width
+                mwidth = maxWidth
                 mheight = image.Height * factor
-            ElseIf image.Width < c And image.Height > c2 Then
-                factor = c2 / image.Height
-                mheight = c2
+            ElseIf image.Width < maxWidth And image.Height > maxHeight Then
+                factor = maxHeight / image.Height
+                mheight = maxHeight
                 mwidth = image.Width * factor
-            ElseIf image.Width > c And image.Height > c2 Then
+            ElseIf image.Width > maxWidth And image.Height > maxHeight Then
                 If image.Width > image.Height Then
-                    factor = c / image.Width
-                    mwidth = c
+                    factor = maxWidth / image.Width
+                    mwidth = maxWidth
                     mheight = factor * image.Height
                 ElseIf image.Width <= image.Height Then
-                    factor = c2 / image.Height
-                    mheight = c2
+                    factor = maxHeight / image.Height
+                    mheight = maxHeight
                     mwidth = image.Width * factor
                 End If
             Else
@@ -95,7 +95,7 @@ Public Class Form1
             ' the Else branch, and 500x480 is scaled by width to 445x427, which is still too tall.
             ' Each pass shrinks the view by 1% and keeps factor in step, so the crop maths still
             ' matches the view. The 500x480 case takes about 25 passes.
-            Do While mwidth > c Or mheight > c2
+            Do While mwidth > maxWidth Or mheight > maxHeight
                 mwidth = mwidth * 0.99
                 mheight = mheight * 0.99
                 factor = factor * 0.99
@@ -220,30 +220,30 @@ Public Class Form1
 
                     'Resizes picture to fulfil the pbox
 
-                    Dim c As Integer = 445 'sets max width
-                    Dim c2 As Integer = 333 'sets max height
+                    Dim maxWidth As Integer = 445 'sets max width
+                    Dim maxHeight As Integer = 333 'sets max height
                     Dim mwidth As Integer 'It can als change height
                     Dim mheight As Integer 'It can also change width
                     Dim previewFactor As Double
 
                     ' previewFactor only sizes the preview. factor is left alone because p is
                     ' disabled until the preview is closed.
-                    If crp.Width > c And crp.Height < c2 Then
-                        previewFactor = c / crp.Width
-                        mwidth = c
+                    If crp.Width > maxWidth And crp.Height < maxHeight Then
+                        previewFactor = maxWidth / crp.Width
+                        mwidth = maxWidth
                         mheight = crp.Height * previewFactor
-                    ElseIf crp.Width < c And crp.Height > c2 Then
-                        previewFactor = c2 / crp.Height
-                        mheight = c2
+                    ElseIf crp.Width < maxWidth And crp.Height > maxHeight Then
+                        previewFactor = maxHeight / crp.Height
+                        mheight = maxHeight
                         mwidth = crp.Width * previewFactor
-                    ElseIf crp.Width > c And crp.Height > c2 Then
+                    ElseIf crp.Width > maxWidth And crp.Height > maxHeight Then
                         If crp.Width > crp.Height Then
-                            previewFactor = c / crp.Width
-                            mwidth = c
+                            previewFactor = maxWidth / crp.Width
+                            mwidth = maxWidth
                             mheight = previewFactor * crp.Height
                         ElseIf crp.Width <= crp.Height Then
-                            previewFactor = c2 / crp.Height
-                            mheight = c2
+                            previewFactor = maxHeight / crp.Height
+                            mheight = maxHeight
                             mwidth = crp.Width * previewFactor
                         End If
                     Else
@@ -251,7 +251,7 @@ Public Class Form1
                         mheight = crp.Height
                     End If
 
-                    Do While mwidth > c Or mheight > c2
+                    Do While mwidth > maxWidth Or mheight > maxHeight
                         mwidth = mwidth * 0.99
                         mheight = mheight * 0.99
                     Loop
