@@ -20,8 +20,8 @@ Public Class Form1
     Dim cropWidth As Integer
     Dim cropHeight As Integer
     Dim curdir As String
-    Dim cx As Integer
-    Dim d As Integer
+    Dim viewCropX As Integer
+    Dim viewCropY As Integer
     Public cropPen As Pen
     Public cropPenSize As Integer = 1
     Public cropDashStyle As System.Drawing.Drawing2D.DashStyle = System.Drawing.Drawing2D.DashStyle.Dash
@@ -137,9 +137,9 @@ Public Class Form1
                 Exit Sub
             End If
             Me.Cursor = System.Windows.Forms.Cursors.Default
-            cropX = cx
-            cropY = d
-            ' cx and d hold the normalised top-left corner in view pixels; dividing by factor
+            cropX = viewCropX
+            cropY = viewCropY
+            ' viewCropX and viewCropY hold the normalised top-left corner in view pixels; dividing by factor
             ' turns them into source pixels. With factor 0.5, a view point at x 100 becomes source
             ' x 200.
             cropX = cropX / factor
@@ -293,29 +293,29 @@ Public Class Form1
                 Dim ey As Integer = e.Y
                 ' Works on copies of the press point, so dragging up or left still gives a
                 ' top-left corner and a positive width and height.
-                cx = cropX
-                d = cropY
+                viewCropX = cropX
+                viewCropY = cropY
                 Dim c As Integer
-                If ex < cx Then
-                    c = cx
-                    cx = ex
+                If ex < viewCropX Then
+                    c = viewCropX
+                    viewCropX = ex
                     ex = c
                 End If
-                If ey < d Then
-                    c = d
-                    d = ey
+                If ey < viewCropY Then
+                    c = viewCropY
+                    viewCropY = ey
                     ey = c
                 End If
-                If cx < 0 Then cx = 0
+                If viewCropX < 0 Then viewCropX = 0
                 ' Keeps the right and bottom edges inside the view.
                 If ex > p.Width Then ex = p.Width - 5
-                If d < 0 Then d = 0
+                If viewCropY < 0 Then viewCropY = 0
                 If ey > p.Height Then ey = p.Height - 5
-                cropWidth = ex - cx
-                cropHeight = ey - d
+                cropWidth = ex - viewCropX
+                cropHeight = ey - viewCropY
                 ' Drawn straight on the control, so the Refresh on the next move erases it.
                 Using g As Graphics = p.CreateGraphics
-                    g.DrawRectangle(cropPen, cx, d, cropWidth, cropHeight)
+                    g.DrawRectangle(cropPen, viewCropX, viewCropY, cropWidth, cropHeight)
                 End Using
                 ' From here on cropWidth and cropHeight are in source pixels, using the same
                 ' factor as the corner. A 100 px wide drag at factor 0.5 gives a 200 px wide crop.
